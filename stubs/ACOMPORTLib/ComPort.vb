@@ -23,6 +23,7 @@ Public Class ComPort
 
   Private _lastError As Integer = 0
   Private _stream As FileStream
+  Private _devices As String() = New String() {}
 
   Public ReadOnly Property LastError() As Integer
     Get
@@ -47,14 +48,16 @@ Public Class ComPort
     Return astrNames
   End Function
 
+  ' Lists the devices once; GetDevice then reads from that same list.
   Public Function GetDeviceCount() As Integer
     _lastError = 0
-    Return DeviceNames().Length
+    _devices = DeviceNames()
+    Return _devices.Length
   End Function
 
   Public Function GetDevice(ByVal iIndex As Integer) As String
     _lastError = 0
-    Return DeviceNames()(iIndex)
+    Return _devices(iIndex)
   End Function
 
   Private Function DeviceFile() As String
