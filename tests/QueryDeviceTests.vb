@@ -19,14 +19,15 @@ Public Class QueryDeviceTests
 
   <Fact>
   Public Sub QueriesCom1AtChosenBaudRate()
-    Dim strOutput As String = Run("1", "9600", "ATI0", "QUIT")
+    Dim strOutput As String = Run("1", "fast", "9600", "ATI0", "QUIT")
+    Assert.Matches("(Enter baudrate .*\n  > ){2}Open", strOutput)
     Assert.Matches("(?s)Open, result: 0 \(.+\)\n.*  <- ATI0\n  <- OK\n.*Close, result: 0 \(.+\)\nReady\.", strOutput)
   End Sub
 
   <Fact>
   Public Sub AsksAgainPastTheMenuThenQueriesNamedDevice()
-    Dim strOutput As String = Run("11", "10", "ATI0", "QUIT")
-    Assert.Matches("  9: Modem-A\n  10: Modem-B\n  >   >   Selected device: Modem-B", strOutput)
+    Dim strOutput As String = Run("", "x", "11", "10", "ATI0", "QUIT")
+    Assert.Matches("  9: Modem-A\n  10: Modem-B\n(  > ){4}  Selected device: Modem-B", strOutput)
     Assert.DoesNotContain("baudrate", strOutput)
     Assert.Matches("  <- ATI0\n  <- OK", strOutput)
   End Sub

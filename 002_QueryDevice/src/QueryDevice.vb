@@ -11,10 +11,12 @@ Module QueryDevice
         cp.Device = AskDevice(cp)
 
         If cp.Device.Substring(0, 3) = "COM" Then
-            strBaudRate = Ask("Enter baudrate (empty string means: default baudrate):", True)
-            ' An empty entry becomes 0, which the prompt describes as the default baud rate.
-            If strBaudRate = "" Then strBaudRate = "0"
-            cp.BaudRate = Integer.Parse(strBaudRate)
+            ' An empty entry becomes 0, which the prompt describes as the default baud rate. Any
+            ' other entry that is no number asks again.
+            Do
+                strBaudRate = Ask("Enter baudrate (empty string means: default baudrate):", True)
+                If strBaudRate = "" Then strBaudRate = "0"
+            Loop Until Integer.TryParse(strBaudRate, cp.BaudRate)
         End If
 
         cp.Open()
@@ -46,6 +48,7 @@ Module QueryDevice
 
         Dim i As Integer
         Dim iTemp As Integer
+        Dim iSel As Integer
         Dim strDeviceSel As Object = ""
         Dim strDevice As Object = ""
 
@@ -71,8 +74,10 @@ Module QueryDevice
             strDeviceSel = System.Console.ReadLine()
 
             ' Numbers below i map to COMn. Numbers from i to i + iTemp - 1 map to device index
-            ' (number - i). Any other number leaves strDevice empty, so the prompt repeats.
-            If Integer.Parse(CStr(strDeviceSel)) < i Then
+            ' (number - i). Any other number, or an entry that is no number, leaves strDevice
+            ' empty, so the prompt repeats.
+            If Not Integer.TryParse(CStr(strDeviceSel), iSel) Then
+            ElseIf Integer.Parse(CStr(strDeviceSel)) < i Then
                 strDevice = "COM" + Integer.Parse(CStr(strDeviceSel)).ToString
             ElseIf Integer.Parse(CStr(strDeviceSel)) < i + iTemp Then
                 strDevice = objComport.GetDevice(Integer.Parse(CStr(strDeviceSel)) - i)
@@ -98,7 +103,7 @@ Module QueryDevice
         Do
             System.Console.Write("  > ")
             input = System.Console.ReadLine
-            If input.Length > 1 Then output = input
+            If input.Length > 0 Then output = input
         Loop Until output <> "" Or bAllowEmpty
 
         'Return value
