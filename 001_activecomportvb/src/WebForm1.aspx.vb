@@ -25,7 +25,7 @@ Public Class WebForm1
   Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     'Put user code to initialize the page here
     ' setup baudrates to list
-    Dim astrBand As String() = { _
+    Dim astrBaudRates As String() = { _
       "Default", "110", "300", "600", "1200", "2400", _
       "4800", "9600", "14400", "19200", "38400", "56000", _
       "57600", "115200"}
@@ -58,7 +58,7 @@ Public Class WebForm1
 
 
       _ctlBaudrate.Items.Clear()
-      For Each strBaud As Object In astrBand
+      For Each strBaud As String In astrBaudRates
         _ctlBaudrate.Items.Add(strBaud)
       Next
 
@@ -82,7 +82,7 @@ Public Class WebForm1
       ' "Default" is sent to the component as baud rate 0.
       _objComPort.BaudRate = 0
     Else
-      _objComPort.BaudRate = Int32.Parse(_ctlBaudrate.SelectedItem.Value.ToString())
+      _objComPort.BaudRate = Int32.Parse(_ctlBaudrate.SelectedItem.Value)
     End If
 
     _objComPort.Open()
@@ -112,7 +112,7 @@ Public Class WebForm1
   Private Function WriteCommand(ByVal strCommand) As Integer
 
 
-    _objComPort.WriteString(CType(strCommand, String))
+    _objComPort.WriteString(strCommand)
 
     Return _objComPort.LastError
 
