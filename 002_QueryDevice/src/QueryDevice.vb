@@ -47,10 +47,10 @@ Module QueryDevice
     Private Function AskDevice(ByVal objComport As Object) As String
 
         Dim i As Integer
-        Dim iTemp As Integer
+        Dim iDevice As Integer
         Dim iSel As Integer
-        Dim strDeviceSel As Object = ""
-        Dim strDevice As Object = ""
+        Dim strDeviceSel As String = ""
+        Dim strDevice As String = ""
 
         Console.WriteLine("Select a device: ")
 
@@ -59,13 +59,13 @@ Module QueryDevice
             System.Console.WriteLine("  " + i.ToString + ": COM" + i.ToString)
         Next i
 
-        ' After this loop, iTemp equals GetDeviceCount, which the selection check below relies
+        ' After this loop, iDevice equals GetDeviceCount, which the selection check below relies
         ' on.
-        For iTemp = 0 To objComport.GetDeviceCount() - 1
+        For iDevice = 0 To objComport.GetDeviceCount() - 1
             ' The For loop leaves i at 9, so extra devices are numbered from 9 upward. With
             ' two devices, they show as 9 and 10.
-            System.Console.WriteLine("  " + (i + iTemp).ToString() + ": " + objComport.GetDevice(iTemp).ToString)
-        Next iTemp
+            System.Console.WriteLine("  " + (i + iDevice).ToString() + ": " + objComport.GetDevice(iDevice).ToString)
+        Next iDevice
 
 
         Do While strDevice = ""
@@ -73,21 +73,21 @@ Module QueryDevice
             System.Console.Write("  > ")
             strDeviceSel = System.Console.ReadLine()
 
-            ' Numbers below i map to COMn. Numbers from i to i + iTemp - 1 map to device index
+            ' Numbers below i map to COMn. Numbers from i to i + iDevice - 1 map to device index
             ' (number - i). Any other number, or an entry that is no number, leaves strDevice
             ' empty, so the prompt repeats.
-            If Not Integer.TryParse(CStr(strDeviceSel), iSel) Then
-            ElseIf Integer.Parse(CStr(strDeviceSel)) < i Then
-                strDevice = "COM" + Integer.Parse(CStr(strDeviceSel)).ToString
-            ElseIf Integer.Parse(CStr(strDeviceSel)) < i + iTemp Then
-                strDevice = objComport.GetDevice(Integer.Parse(CStr(strDeviceSel)) - i)
+            If Not Integer.TryParse(strDeviceSel, iSel) Then
+            ElseIf iSel < i Then
+                strDevice = "COM" + iSel.ToString
+            ElseIf iSel < i + iDevice Then
+                strDevice = objComport.GetDevice(iSel - i)
             End If
 
         Loop
 
         System.Console.WriteLine("  Selected device: " & strDevice & vbCrLf)
 
-        AskDevice = CStr(strDevice)
+        AskDevice = strDevice
 
     End Function
 
@@ -130,15 +130,15 @@ Module QueryDevice
 
     Private Function WriteCommand(ByVal objComport As Object) As Boolean
 
-        Dim strTemp As String
+        Dim strCommand As String
 
         System.Console.Write("Enter command (enter QUIT to stop the program):" & vbCrLf & "  > ")
-        strTemp = System.Console.ReadLine
+        strCommand = System.Console.ReadLine
 
         ' QUIT is also sent to the device before the loop stops.
-        objComport.WriteString(strTemp)
+        objComport.WriteString(strCommand)
 
-        If strTemp = "QUIT" Then
+        If strCommand = "QUIT" Then
             WriteCommand = False
         Else
             WriteCommand = True
